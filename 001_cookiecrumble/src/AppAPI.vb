@@ -10,7 +10,8 @@ Imports System.Management
 
 Public Class AppAPI
 
-    Private API_URL As String = "http://api.vendor.example"
+    ' CC_API_URL, where it is set, points the program at another licence server.
+    Private API_URL As String = If(Environment.GetEnvironmentVariable("CC_API_URL"), "http://api.vendor.example")
 
     Private m_hddserial As String 'Hard drive serial number
     Private m_xhddserial As String 'Hard drive serial number
@@ -99,6 +100,7 @@ Public Class AppAPI
                         req.ContentLength = postData.Length + 2 ' Must set with post data length + 2, this is necessary
 
                         streamW = New System.IO.StreamWriter(req.GetRequestStream())
+                        streamW.NewLine = vbCrLf ' the two characters counted above, on every platform
                         streamW.WriteLine(postData) ' Writing post data to server
                         streamW.Close() 'Necessary. Never hang out / flush out your writer.
 
@@ -107,6 +109,7 @@ Public Class AppAPI
 
                         lc = 0
                         pageContent = reader.ReadToEnd()
+                        response.Close() ' Mono holds the connection, one of two per server, until then
                         Return pageContent
                     Catch ex As System.Net.WebException
                         errMessage = ex.Message
@@ -173,7 +176,7 @@ Public Class AppAPI
 
     ReadOnly Property DemoDaysRemaing() As Integer
         Get
-            Return CInt((m_demoTimeout \ 86400) + Int(m_demoTimeout Mod 86400 > 0))
+            Return CInt((m_demoTimeout \ 86400) - Int(m_demoTimeout Mod 86400 > 0)) ' True is -1: a part-day counts as a whole one
         End Get
     End Property
 
@@ -204,6 +207,18 @@ Public Class AppAPI
 
         RESPONCE = 2
         NO_MORE_IPS = 3
+
+        ' Second names of the same answers, as the program's windows read them.
+        SHOW_TIME = DEMO_EXPIRED
+        TRIAL_KEY = RESPONCE
+        FRAUD_LIST = FRAUD
+        NOT_AUTHORIZED = FAILED_HDD_KEY
+        BAD_KEY = FAILED_SERIAL
+        KeyInvalid = FAILED_SERIAL
+        KeyRevoked = FAILED_HDD_KEY
+        KeyDisabled = FRAUD
+        KeyValidTrial = AUTHORIZED
+        KeyValidExpired = AUTHORIZED
     End Enum
 
     Enum PremiumStatus
