@@ -8,8 +8,8 @@ Module globals
     Public myAPI As New AppAPI
     Public Resources As New cResources
     Public appState As ApplicationState
-    Public scaleX As Double
-    Public scaleY As Double
+    Public scaleX As Single
+    Public scaleY As Single
     Public startup_args As String()
     ''' <summary>
     ''' Module fields are initialized in declaration order, so Resources must stay above this line.
@@ -18,7 +18,8 @@ Module globals
     Private myUniqueIdentifier As String = String.Empty
 
     Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As Long) As Long
-    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    ' LPStr passes Nothing as a null pointer; Mono's marshalling of a Declare's String fails on Nothing.
+    Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     Private Declare Function PostMessage Lib "user32.dll" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Public Declare Function SendMessage Lib "user32.dll" Alias "SendMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private Const WM_CLOSE = &H10
@@ -238,8 +239,25 @@ Module globals
         ' WaitOne returns False when another process already holds a mutex of this name. The first
         ' copy gets ownership and keeps it for its lifetime because myMutex is a module field, so
         ' every later copy started from the same path sees True here.
+        ' Mono keeps a named mutex inside its process, so there the first copy is the one started
+        ' first of those with this name, which /kill finds too.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then Return Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Any(Function(p) p.StartTime < Process.GetCurrentProcess.StartTime)
         Return Not myMutex.WaitOne(1, True)
     End Function
+
+    ''' <summary>
+    ''' Brings a window back: visible, at its normal size, and to the front without staying on top.
+    ''' </summary>
+    Public Sub BringBack(ByVal frm As Form)
+        frm.Visible = True
+        frm.WindowState = FormWindowState.Normal
+        frm.TopMost = True
+        frm.TopMost = False
+    End Sub
+
+    Private Sub AppContext_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AppContext.DoubleClick
+        BringBack(AppContext.MainForm)
+    End Sub
 
     Public Function FirefoxInstalled() As Boolean
         Try
@@ -254,8 +272,9 @@ Module globals
             Dim gotProduct As Boolean = False
 
             For Each appKey In keyList
-                ' Short-circuit the loop when the app is found.
-                If appKey.StartsWith("Mozilla Firefox") Then
+                ' Short-circuit the loop when the app is found. Key names ignore case, and Mono's
+                ' registry gives them in lowercase.
+                If appKey.StartsWith("Mozilla Firefox", StringComparison.OrdinalIgnoreCase) Then
                     gotProduct = True
                     Exit For
                 End If
@@ -290,8 +309,9 @@ Module globals
             Dim gotProduct As Boolean = False
 
             For Each appKey In keyList
-                ' Short-circuit the loop when the app is found.
-                If appKey.StartsWith("Google Chrome") Then
+                ' Short-circuit the loop when the app is found. Key names ignore case, and Mono's
+                ' registry gives them in lowercase.
+                If appKey.StartsWith("Google Chrome", StringComparison.OrdinalIgnoreCase) Then
                     gotProduct = True
                     Exit For
                 End If
