@@ -206,12 +206,12 @@ Public Class ActivationKeyForm
     Private Sub key_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' This runs on every activation, so returning from the receipt fills the fields. It also
         ' replaces anything already typed whenever key-shaped text is on the clipboard.
-        If Clipboard.GetDataObject().GetDataPresent(DataFormats.Text) Then
+        If Clipboard.ContainsText() Then ' GetDataObject() is Nothing for an empty clipboard under Mono
             Dim i As String = CType(Clipboard.GetDataObject().GetData(DataFormats.Text), String)
             ' Finds six runs of four word characters anywhere in the clipboard text, with optional
             ' dashes between them. For example, "Key: ABCD-1234-EFGH-5678-IJKL-9012" or
             ' "ABCD1234EFGH5678IJKL9012" both give groups 1 to 6.
-            Dim re As New Regex("([\w]{4})-*([\w]{4})-*([\w]{4})-*([\w]{4})-*([\w]{4})-*([\w]{4})-*")
+            Dim re As New Regex(TextBoxPaste.KeyPattern)
             Dim m As Match = re.Match(i)
             If (m.Success) Then
                 PasteKey(m.Groups)
