@@ -8,6 +8,7 @@ Public Class PartsTests
 
     Private Const WM_LBUTTONDOWN As Integer = &H201
     Private Const WM_LBUTTONUP As Integer = &H202
+    Private Const WM_MOUSEMOVE As Integer = &H200
     Private Const WM_MOUSE_ENTER As Integer = &H401 ' Mono's message for the pointer coming in
 
     <Fact>
@@ -63,6 +64,20 @@ Public Class PartsTests
             PostMessageA(box, WM_LBUTTONUP, 0, &H70007)
             Assert.Equal(&H80, CloseBoxGray(bar))
             Assert.True(clicked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TitleBarDragMovesTheWindow()
+        Using host As New Form
+            Dim bar As New gdtitle.gdTitleBar With {.Dock = DockStyle.Top}
+            host.Controls.Add(bar)
+            host.Show()
+            Pump()
+            Dim start As Point = host.Location
+            PostMessageA(bar.lblCap.Handle, WM_LBUTTONDOWN, 1, &H50005)
+            PostMessageA(bar.lblCap.Handle, WM_MOUSEMOVE, 1, &HF0019)
+            Assert.True(WaitFor(Function() host.Location = start + New Size(20, 10)))
         End Using
     End Sub
 

@@ -74,6 +74,17 @@ Public Class gdTitleBar
             ' Sends &HA1 (WM_NCLBUTTONDOWN) with hit-test 2 (HTCAPTION) for the parent window, so
             ' Windows runs its own move loop as if its caption were grabbed.
             Me.DefWndProc(Message.Create(Me.Parent.Handle, &HA1, New IntPtr(2), IntPtr.Zero))
+            _grab = e.Location
+        End If
+    End Sub
+
+    Private _grab As Point
+
+    Private Sub lblCap_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblCap.MouseMove
+        ' Mono runs no move loop for the message above, so there the caption moves the window
+        ' itself while the left button is down; under Windows no move reaches here meanwhile.
+        If e.Button = Windows.Forms.MouseButtons.Left Then
+            Me.Parent.Location += New Size(e.X - _grab.X, e.Y - _grab.Y)
         End If
     End Sub
 
