@@ -24,7 +24,7 @@ build() {
 }
 
 # The environment of every run: the stand-ins for Windows, its registry and the licence server.
-export MONO_CONFIG=$out/mono.config MONO_REGISTRY_PATH=$root/stubs/registry MONO_IOMAP=all
+export MONO_CONFIG=$out/mono.config MONO_REGISTRY_PATH=$root/stubs/registry
 export CC_API_URL=${CC_API_URL:-http://127.0.0.1:$port/}
 
 # Runs the command on the display, or on a new Xvfb with a window manager, which Mono's Windows
@@ -57,7 +57,7 @@ case "${1:-}" in
         # The tests' own registry: a copy of the stand-in's, and a new home for the current user's.
         MONO_REGISTRY_PATH=$(mktemp -d) HOME=$(mktemp -d)
         cp -r stubs/registry/. "$MONO_REGISTRY_PATH"
-        with_licence_server display mono "$runner" tests/bin/Release/net48/tests.dll -noappdomain -parallel none "${@:2}" \
+        with_licence_server display timeout 1200 mono "$runner" tests/bin/Release/net48/tests.dll -noappdomain -parallel none "${@:2}" \
             | tee "$out/test.log"
         status=${PIPESTATUS[0]}
         set -e

@@ -8,81 +8,61 @@ Public Class ProgramTests
     ' loader's own title, the program's name, is also that of a hidden window of GTK's.)
     Private Const LOADER As String = "&Continue"
 
-    Private Shared Sub [End](ByVal program As Process)
-        If Not program.HasExited Then program.Kill()
-        program.WaitForExit()
+    ''' <summary>
+    ''' Starts the program with the arguments, checks it, and ends it if it still runs.
+    ''' </summary>
+    Private Shared Sub Run(ByVal check As Action(Of Process), ByVal ParamArray args As String())
+        Using program As Process = StartProgram(args)
+            Try
+                check(program)
+            Finally
+                If Not program.HasExited Then program.Kill()
+                program.WaitForExit()
+            End Try
+        End Using
     End Sub
 
     <Fact>
     Public Sub StartWithoutKeyShowsTheLoader()
-        Using program As Process = StartProgram()
-            Try
-                Assert.True(WindowShows(LOADER))
-            Finally
-                [End](program)
-            End Try
-        End Using
+        Run(Sub(program) Assert.True(WindowShows(LOADER)))
     End Sub
 
     <Fact>
     Public Sub SavedKeyThatServerRejectsIsClearedAndTheProgramEnds()
         Dim settings As New ccprf.ccprf.CC_Settings
         settings.Key = "ABCD-1234-EFGH-5678-IJKL-9012"
-        Using program As Process = StartProgram()
-            Try
+        Run(Sub(program)
                 Assert.True(WindowShows("Product Key Invalid"))
                 PostMessageA(FindWindowA(Nothing, "Product Key Invalid"), WM_CLOSE, 0, 0)
                 Assert.True(program.WaitForExit(10000))
-            Finally
-                [End](program)
-            End Try
-        End Using
+            End Sub)
         ' The next start takes the path of no saved key.
         StartWithoutKeyShowsTheLoader()
     End Sub
 
     <Fact>
     Public Sub RegOpensTheKeyWindow()
-        Using program As Process = StartProgram("/reg")
-            Try
-                Assert.True(WindowShows("Software Activation Key"))
-            Finally
-                [End](program)
-            End Try
-        End Using
+        Run(Sub(program) Assert.True(WindowShows("Software Activation Key")), "/reg")
     End Sub
 
     <Fact>
     Public Sub KillClosesTheRunningCopy()
-        Using killer As Process = StartProgram("/kill")
-            Assert.True(killer.WaitForExit(5000)) ' no copy runs: it ends at once
-        End Using
-        Using program As Process = StartProgram()
-            Try
+        ' With no copy running it ends at once.
+        Run(Sub(killer) Assert.True(killer.WaitForExit(5000)), "/kill")
+        Run(Sub(program)
                 Assert.True(WindowShows(LOADER))
-                Using killer As Process = StartProgram("/kill")
-                    Assert.True(killer.WaitForExit(15000))
-                End Using
+                Run(Sub(killer) Assert.True(killer.WaitForExit(15000)), "/kill")
                 Assert.True(program.WaitForExit(5000))
-            Finally
-                [End](program)
-            End Try
-        End Using
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub SecondCopyEndsAndTheFirstStays()
-        Using program As Process = StartProgram()
-            Try
+        Run(Sub(program)
                 Assert.True(WindowShows(LOADER))
-                Using second As Process = StartProgram()
-                    Assert.True(second.WaitForExit(10000))
-                End Using
+                Run(Sub(second) Assert.True(second.WaitForExit(10000)))
                 Assert.False(program.HasExited)
-            Finally
-                [End](program)
-            End Try
-        End Using
+            End Sub)
     End Sub
 
 End Class

@@ -236,12 +236,15 @@ Module globals
         ' broadcast from a second copy reaches the first. It is set here, so it is only valid
         ' after PrevInstance has run.
         MessageId = RegisterWindowMessage(myUniqueIdentifier)
+        ' Mono keeps a named mutex inside its process, so there the first copy is the one started
+        ' first of those with this name, which /kill finds too.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Dim started As Date = Process.GetCurrentProcess.StartTime
+            Return Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Any(Function(p) p.StartTime < started)
+        End If
         ' WaitOne returns False when another process already holds a mutex of this name. The first
         ' copy gets ownership and keeps it for its lifetime because myMutex is a module field, so
         ' every later copy started from the same path sees True here.
-        ' Mono keeps a named mutex inside its process, so there the first copy is the one started
-        ' first of those with this name, which /kill finds too.
-        If Environment.OSVersion.Platform = PlatformID.Unix Then Return Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Any(Function(p) p.StartTime < Process.GetCurrentProcess.StartTime)
         Return Not myMutex.WaitOne(1, True)
     End Function
 
