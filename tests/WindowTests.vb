@@ -25,6 +25,21 @@ Public Class WindowTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LoaderLetsAGrantedTrialWithPartOfADayLeftContinue()
+        ' What a granted trial answer sets: the trial, and the server's ZTIME (1 day, 1 hour, 1 minute, 1 second).
+        myAPI = New AppAPI
+        GetType(AppAPI).GetField("m_demo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(myAPI, True)
+        GetType(AppAPI).GetField("m_demoTimeout", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(myAPI, 90061)
+        Using f As loader = ShowLoader(ApplicationState.SHOW_TIME)
+            Assert.True(f.cmdContinue.Enabled)
+            f.cmdContinue.PerformClick()
+            Pump()
+            Assert.IsType(Of frmMain)(cookiecrumble.globals.AppContext.MainForm)
+            cookiecrumble.globals.AppContext.MainForm.Close()
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(CInt(ApplicationState.EXPIRED), "has expired", False)>
     <InlineData(CInt(ApplicationState.MUST_REG), "must be registered", False)>

@@ -176,7 +176,7 @@ Public Class AppAPI
 
     ReadOnly Property DemoDaysRemaing() As Integer
         Get
-            Return CInt((m_demoTimeout \ 86400) - Int(m_demoTimeout Mod 86400 > 0)) ' True is -1: a part-day counts as a whole one
+            Return CInt((m_demoTimeout \ 86400) + Int(m_demoTimeout Mod 86400 > 0))
         End Get
     End Property
 
