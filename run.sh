@@ -12,7 +12,7 @@ port=${CC_PORT:-8765}
 
 build() {
     mkdir -p "$out"
-    gcc -shared -fPIC -O2 -Wall -o "$out/libwinapi.so" stubs/winapi.c -lX11
+    gcc -shared -fPIC -O2 -Wall -o "$out/libwinapi.so" stubs/winapi.c -lX11 -lXRes
     # Mono's own config, with the Windows DLLs that the program calls mapped to the stand-in.
     sed -e '/<dllmap dll="gdi32.dll"/d' -e "s|</configuration>|\t<dllmap dll=\"i:user32\" target=\"$out/libwinapi.so\"/>\n\t<dllmap dll=\"i:user32.dll\" target=\"$out/libwinapi.so\"/>\n\t<dllmap dll=\"gdi32.dll\" target=\"$out/libwinapi.so\"/>\n\t<dllmap dll=\"kernel32\" target=\"$out/libwinapi.so\"/>\n</configuration>|" \
         /etc/mono/config > "$out/mono.config"

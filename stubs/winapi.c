@@ -8,8 +8,11 @@
  */
 #include <X11/Xlib.h>
 #include <X11/Xutil.h>
+#include <X11/extensions/XRes.h>
+#include <poll.h>
 #include <stdint.h>
 #include <string.h>
+#include <sys/syscall.h>
 #include <unistd.h>
 
 static Display *dpy;
@@ -171,28 +174,32 @@ int SetWindowTextA(intptr_t hwnd, const char *text)
     return 1;
 }
 
-static int gone;
-static int on_error(Display *d, XErrorEvent *e) { gone = 1; return 0; }
-
-/* A window handle is signalled when its window is destroyed: WAIT_OBJECT_0 (0) then, else
- * WAIT_TIMEOUT (0x102) once the milliseconds have run out. */
-int64_t WaitForSingleObject(intptr_t handle, int64_t milliseconds)
+/* A window's process is the one of the X client that made the window (X-Resource extension). */
+int GetWindowThreadProcessId(intptr_t hwnd, int *pid)
 {
     Display *d = display();
-    XWindowAttributes attrs;
-    int (*old)(Display *, XErrorEvent *);
-    int64_t waited;
-    if (!d)
-        return 0xFFFFFFFF;
-    old = XSetErrorHandler(on_error);
-    gone = 0;
-    for (waited = 0;; waited += 50) {
-        XGetWindowAttributes(d, (Window)handle, &attrs);
-        XSync(d, False);
-        if (gone || waited >= milliseconds)
-            break;
-        usleep(50000);
-    }
-    XSetErrorHandler(old);
-    return gone ? 0 : 0x102;
+    XResClientIdSpec spec = { (XID)hwnd, XRES_CLIENT_ID_PID_MASK };
+    XResClientIdValue *ids = NULL;
+    long count = 0;
+    *pid = 0;
+    if (d && XResQueryClientIds(d, 1, &spec, &count, &ids) == Success && count > 0)
+        *pid = XResGetClientPid(&ids[0]);
+    XResClientIdsDestroy(count, ids);
+    return *pid > 0 ? *pid : 0;
+}
+
+/* A process handle is a pidfd of the process, which is signalled when the process ends. */
+intptr_t OpenProcess(int access, int inherit, int pid)
+{
+    int fd = (int)syscall(SYS_pidfd_open, pid, 0);
+    return fd < 0 ? 0 : fd;
+}
+
+/* Only a process handle is waitable: WAIT_OBJECT_0 (0) when its process has ended, WAIT_TIMEOUT
+ * (0x102) once the milliseconds have run out, and WAIT_FAILED for any other handle, as a window's. */
+int WaitForSingleObject(intptr_t handle, int milliseconds)
+{
+    struct pollfd p = { (int)handle, POLLIN, 0 };
+    int ready = handle > 0 ? poll(&p, 1, milliseconds) : -1;
+    return ready < 0 || (p.revents & POLLNVAL) ? (int)0xFFFFFFFF : ready ? 0 : 0x102;
 }

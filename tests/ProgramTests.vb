@@ -53,6 +53,8 @@ Public Class ProgramTests
                 Assert.True(WindowShows(LOADER))
                 Run(Sub(killer) Assert.True(killer.WaitForExit(15000)), "/kill")
                 Assert.True(program.WaitForExit(5000))
+                ' It closed by itself within the grace period, before the kill.
+                Assert.Equal(0, program.ExitCode)
             End Sub)
     End Sub
 

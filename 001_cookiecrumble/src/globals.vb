@@ -17,7 +17,9 @@ Module globals
     Public PRODUCT_ID As String = Resources.GetString("PRODUCT_ID")
     Private myUniqueIdentifier As String = String.Empty
 
-    Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As Long) As Long
+    Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As Integer) As Integer
+    Private Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Boolean, ByVal dwProcessId As Integer) As IntPtr
+    Private Declare Function GetWindowThreadProcessId Lib "user32.dll" (ByVal hwnd As IntPtr, ByRef lpdwProcessId As Integer) As Integer
     ' LPStr passes Nothing as a null pointer; Mono's marshalling of a Declare's String fails on Nothing.
     Private Declare Function FindWindow Lib "user32.dll" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     Private Declare Function PostMessage Lib "user32.dll" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
@@ -77,6 +79,7 @@ Module globals
         Dim MyProcess As System.Diagnostics.Process
         Dim hDC As IntPtr
         Dim lret As Long
+        Dim ExistingPid As Integer
 
         uiexp.UnhandledExceptionManager.AddHandler()
         startup_args = Args
@@ -90,8 +93,11 @@ Module globals
             If ExistingAppId.Equals(IntPtr.Zero) Then
                 End
             End If
+            GetWindowThreadProcessId(ExistingAppId, ExistingPid)
             PostMessage(ExistingAppId, &H10, 0, 0)
-            lret = WaitForSingleObject(ExistingAppId, 9000)
+            ' A window handle is not waitable: the wait is on the window's process, opened with
+            ' SYNCHRONIZE (&H100000).
+            lret = WaitForSingleObject(OpenProcess(&H100000, False, ExistingPid), 9000)
             ProcessList = Diagnostics.Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
             For Each MyProcess In ProcessList
                 If MyProcess.Id <> Process.GetCurrentProcess.Id Then
