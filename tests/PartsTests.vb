@@ -82,6 +82,22 @@ Public Class PartsTests
     End Sub
 
     <Fact>
+    Public Sub TitleBarRepaintsKeepNoCaptionBitmaps()
+        Using host As New Form With {.Width = 1000}
+            Dim bar As New gdtitle.gdTitleBar With {.Dock = DockStyle.Top}
+            host.Controls.Add(bar)
+            host.Show()
+            Pump()
+            Dim before As Long = Process.GetCurrentProcess().WorkingSet64
+            For i As Integer = 1 To 400
+                bar.lblCap.Refresh()
+            Next
+            ' A caption bitmap of this width kept by each repaint would add some 40 MB.
+            Assert.InRange(Process.GetCurrentProcess().WorkingSet64 - before, Long.MinValue, 10000000)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ResourceStringsNameTheProduct()
         Dim text As String = cookiecrumble.globals.Resources.GetString("INPUT_KEY")
         Assert.Contains(Application.ProductName, text)

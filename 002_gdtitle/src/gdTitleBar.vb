@@ -63,7 +63,10 @@ Public Class gdTitleBar
     End Sub
 
     Private Sub lblCap_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles lblCap.Paint
-        e.Graphics.DrawImage(CType(captionBar(Me.Width, lblCap.Height), Bitmap), New RectangleF(0, 0, Me.Width, lblCap.Height))
+        ' The bar is new on every paint, so it is disposed once drawn.
+        Using bar As Bitmap = captionBar(Me.Width, lblCap.Height)
+            e.Graphics.DrawImage(bar, New RectangleF(0, 0, Me.Width, lblCap.Height))
+        End Using
     End Sub
 
     Private Sub lblCap_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblCap.MouseDown
@@ -89,8 +92,8 @@ Public Class gdTitleBar
     End Sub
 
     ''' <summary>
-    ''' Builds a new bitmap of the given size on every call; the bar is repainted at the current
-    ''' width.
+    ''' Builds a new bitmap of the given size on every call, which the caller disposes; the bar is
+    ''' repainted at the current width.
     ''' </summary>
     Private Function captionBar(ByVal width As Integer, ByVal height As Integer) As Bitmap
 
@@ -114,6 +117,7 @@ Public Class gdTitleBar
         Catch ex As InvalidOperationException
 
         End Try
+        brush.Dispose()
 
 
         If Not _image Is Nothing Then
@@ -121,8 +125,10 @@ Public Class gdTitleBar
         End If
 
         ' For height 24 these two lines fill rows 22 and 23.
-        g.DrawLine(New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), 0, height - 2, width, height - 2)
-        g.DrawLine(New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1), 0, height - 1, width, height - 1)
+        Using upperPen As New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), lowerPen As New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1)
+            g.DrawLine(upperPen, 0, height - 2, width, height - 2)
+            g.DrawLine(lowerPen, 0, height - 1, width, height - 1)
+        End Using
 
         g.Dispose()
 
