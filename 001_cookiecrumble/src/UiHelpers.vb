@@ -12,6 +12,7 @@ Module UiHelpers
             shadow.FillRectangle(brush, New RectangleF(0, 0, width, height))
         Catch ex As InvalidOperationException
         End Try
+        brush.Dispose()
         shadow.Dispose()
 
         Return outline
@@ -45,9 +46,15 @@ Module UiHelpers
         Catch ex As InvalidOperationException
         End Try
 
-        shadow.DrawImage(globals.Resources.GetImage("cap"), 0, 0)
-        shadow.DrawLine(New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), 0, height - 2, width, height - 2)
-        shadow.DrawLine(New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1), 0, height - 1, width, height - 1)
+        brush.Dispose()
+
+        Using cap As Image = globals.Resources.GetImage("cap")
+            shadow.DrawImage(cap, 0, 0)
+        End Using
+        Using upperPen As New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), lowerPen As New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1)
+            shadow.DrawLine(upperPen, 0, height - 2, width, height - 2)
+            shadow.DrawLine(lowerPen, 0, height - 1, width, height - 1)
+        End Using
 
         shadow.Dispose()
 

@@ -41,13 +41,20 @@ Public Class frmAbout
         Try
             ' If anything here throws, the catch skips the rest of the drawing, so the separator
             ' lines are drawn only when the icon draws.
-            e.Graphics.DrawImage(Resources.GetImage("appicon"), New Point(21 * scaleX, 25 * scaleY))
+            ' The icon and the pens are new on every paint, so each is disposed once drawn.
+            Using icon As Image = Resources.GetImage("appicon")
+                e.Graphics.DrawImage(icon, New Point(21 * scaleX, 25 * scaleY))
+            End Using
 
-            e.Graphics.DrawLine(New Pen(Color.DarkGray, 1), 97 * scaleX, 75 * scaleY, 351 * scaleX, 75 * scaleY)
+            Using linePen As New Pen(Color.DarkGray, 1)
+                e.Graphics.DrawLine(linePen, 97 * scaleX, 75 * scaleY, 351 * scaleX, 75 * scaleY)
+            End Using
 
             ' A 50% black line (alpha 128 of 255), one pixel right and down, shadows the gray line
             ' above.
-            e.Graphics.DrawLine(New Pen(Color.FromArgb(128, 0, 0, 0), 1), 98 * scaleX, 76 * scaleY, 352 * scaleX, 76 * scaleY)
+            Using shadowPen As New Pen(Color.FromArgb(128, 0, 0, 0), 1)
+                e.Graphics.DrawLine(shadowPen, 98 * scaleX, 76 * scaleY, 352 * scaleX, 76 * scaleY)
+            End Using
         Catch
         End Try
 
