@@ -23,17 +23,20 @@ Public Class MyAppContext
     Private Sub animateIcon()
         Do While _icoType = icoType.ANI
             System.Threading.Thread.Sleep(250)
-            _waitframe += 1
-            Try
-                _ni.Icon = _res.GetIcon("tray_" & _icoName & _waitframe)
-            Catch
-                Exit Sub
-            End Try
-            ' The counter wraps to 0 before the next increment, so with 3 frames the order is 1,
-            ' 2, 3, 1.
-            If _waitframe >= _icoFrames Then
-                _waitframe = 0
-            End If
+            ' setIcon changes the name, the frame count and the counter under the same lock.
+            SyncLock Me
+                _waitframe += 1
+                Try
+                    _ni.Icon = _res.GetIcon("tray_" & _icoName & _waitframe)
+                Catch
+                    Exit Sub
+                End Try
+                ' The counter wraps to 0 before the next increment, so with 3 frames the order is 1,
+                ' 2, 3, 1.
+                If _waitframe >= _icoFrames Then
+                    _waitframe = 0
+                End If
+            End SyncLock
         Loop
     End Sub
 
@@ -43,9 +46,14 @@ Public Class MyAppContext
             _icoName = Nothing
 
         ElseIf frames > 0 Then
-            _icoType = icoType.ANI
-            _icoName = id
-            _icoFrames = frames
+            ' The counter goes back to the start under the animation's lock, so that a running
+            ' thread never asks a shorter animation for a frame past its end.
+            SyncLock Me
+                _icoType = icoType.ANI
+                _icoName = id
+                _icoFrames = frames
+                _waitframe = 0
+            End SyncLock
         Else
             _icoType = icoType.SOLID
             _icoName = id
@@ -82,8 +90,8 @@ Public Class MyAppContext
 
 
                 ' Only one animation thread exists. A running thread picks up the new name and
-                ' frame count from the fields.
-                If _aniThread Is Nothing Then
+                ' frame count from the fields; one that ended on a frame that failed is replaced.
+                If _aniThread Is Nothing OrElse Not _aniThread.IsAlive Then
                     _aniThread = New Threading.Thread(AddressOf animateIcon)
                     _aniThread.Start()
                 End If
