@@ -78,7 +78,6 @@ Module globals
         Dim ProcessList() As System.Diagnostics.Process
         Dim MyProcess As System.Diagnostics.Process
         Dim hDC As IntPtr
-        Dim lret As Long
         Dim ExistingPid As Integer
 
         uiexp.UnhandledExceptionManager.AddHandler()
@@ -94,10 +93,10 @@ Module globals
                 End
             End If
             GetWindowThreadProcessId(ExistingAppId, ExistingPid)
-            PostMessage(ExistingAppId, &H10, 0, 0)
+            PostMessage(ExistingAppId, WM_CLOSE, 0, 0)
             ' A window handle is not waitable: the wait is on the window's process, opened with
             ' SYNCHRONIZE (&H100000).
-            lret = WaitForSingleObject(OpenProcess(&H100000, False, ExistingPid), 9000)
+            WaitForSingleObject(OpenProcess(&H100000, False, ExistingPid), 9000)
             ProcessList = Diagnostics.Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
             For Each MyProcess In ProcessList
                 If MyProcess.Id <> Process.GetCurrentProcess.Id Then
@@ -115,12 +114,9 @@ Module globals
 
         If PrevInstance() Then
             Dim lpdwrecipients As Integer = BSM_APPLICATIONS
-            Dim FlagsSetting As Integer = 0
-            Dim ReturnValue As Integer
             ' The broadcast goes to applications only and skips this process. It is posted, so
             ' there is no wait for receivers before this copy exits.
-            FlagsSetting = BSF_IGNORECURRENTTASK Or BSF_POSTMESSAGE
-            ReturnValue = BroadcastSystemMessage(FlagsSetting, lpdwrecipients, MessageId, 0, 0)
+            BroadcastSystemMessage(BSF_IGNORECURRENTTASK Or BSF_POSTMESSAGE, lpdwrecipients, MessageId, 0, 0)
             End
         End If
 
