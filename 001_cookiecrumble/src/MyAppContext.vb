@@ -72,13 +72,13 @@ Public Class MyAppContext
 
                 ' Join returns only after animateIcon sees the new type, which can take up to 250
                 ' ms. setIcon must change _icoType first, or Join waits forever.
-                If (_aniThread Is Nothing) = False Then _aniThread.Join()
+                If _aniThread IsNot Nothing Then _aniThread.Join()
                 _aniThread = Nothing
 
                 _ni.Icon = _res.GetIcon("tray_default")
 
             Case icoType.SOLID
-                If (_aniThread Is Nothing) = False Then _aniThread.Join()
+                If _aniThread IsNot Nothing Then _aniThread.Join()
                 _aniThread = Nothing
 
                 _ni.Icon = _res.GetIcon("tray_" & _icoName)
