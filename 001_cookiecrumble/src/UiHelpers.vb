@@ -2,25 +2,25 @@ Imports System.Drawing.Drawing2D
 
 Module UiHelpers
     Public Function frmBackground(ByVal width As Integer, ByVal height As Integer) As Bitmap
-        Dim outline As New Bitmap(width, height)
-        Dim shadow As Graphics = Graphics.FromImage(outline)
+        Dim map As New Bitmap(width, height)
+        Dim g As Graphics = Graphics.FromImage(map)
 
         Dim r As New RectangleF(0, 0, width, height)
         Dim brush As New LinearGradientBrush(r, ColorTranslator.FromHtml("#bdbdbd"), ColorTranslator.FromHtml("#f1f1f1"), LinearGradientMode.ForwardDiagonal)
 
         Try
-            shadow.FillRectangle(brush, New RectangleF(0, 0, width, height))
+            g.FillRectangle(brush, New RectangleF(0, 0, width, height))
         Catch ex As InvalidOperationException
         End Try
         brush.Dispose()
-        shadow.Dispose()
+        g.Dispose()
 
-        Return outline
+        Return map
     End Function
 
     Public Function captionBar(ByVal width As Integer, ByVal height As Integer) As Bitmap
-        Dim outline As New Bitmap(width, height)
-        Dim shadow As Graphics = Graphics.FromImage(outline)
+        Dim map As New Bitmap(width, height)
+        Dim g As Graphics = Graphics.FromImage(map)
 
         Dim r As New RectangleF(0, 0, width, height)
         Dim brush As New LinearGradientBrush(r, ColorTranslator.FromHtml("#525252"), ColorTranslator.FromHtml("#a0a0a0"), LinearGradientMode.Horizontal)
@@ -42,23 +42,23 @@ Module UiHelpers
         brush.InterpolationColors = blend
 
         Try
-            shadow.FillRectangle(brush, New RectangleF(0, 0, width, height))
+            g.FillRectangle(brush, New RectangleF(0, 0, width, height))
         Catch ex As InvalidOperationException
         End Try
 
         brush.Dispose()
 
         Using cap As Image = globals.Resources.GetImage("cap")
-            shadow.DrawImage(cap, 0, 0)
+            g.DrawImage(cap, 0, 0)
         End Using
         Using upperPen As New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), lowerPen As New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1)
-            shadow.DrawLine(upperPen, 0, height - 2, width, height - 2)
-            shadow.DrawLine(lowerPen, 0, height - 1, width, height - 1)
+            g.DrawLine(upperPen, 0, height - 2, width, height - 2)
+            g.DrawLine(lowerPen, 0, height - 1, width, height - 1)
         End Using
 
-        shadow.Dispose()
+        g.Dispose()
 
-        Return outline
+        Return map
     End Function
 
     Public Sub adjustforDPI(ByRef frm As Form, Optional ByVal x As Integer = 0, Optional ByVal y As Integer = 0)
