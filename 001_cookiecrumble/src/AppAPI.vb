@@ -182,16 +182,16 @@ Public Class AppAPI
 
     ReadOnly Property DemoTimeStr() As String
         Get
-            Dim nDays As Integer = CInt(m_demoTimeout \ 86400)
-            Dim nMinutes As Integer = m_demoTimeout Mod 60
-            Dim nHours As Integer = CInt(m_demoTimeout \ 3600) Mod 24
-            Dim nMinutme As Integer = CInt(m_demoTimeout \ 60) Mod 60
+            Dim nDays As Integer = m_demoTimeout \ 86400
+            Dim nSeconds As Integer = m_demoTimeout Mod 60
+            Dim nHours As Integer = (m_demoTimeout \ 3600) Mod 24
+            Dim nMinutes As Integer = (m_demoTimeout \ 60) Mod 60
 
-            If nMinutes > 0 Then
-                nMinutme = (nMinutme + 1) Mod 60
+            If nSeconds > 0 Then
+                nMinutes = (nMinutes + 1) Mod 60
             End If
 
-            Return nDays & " Days, " & nHours & " Hours, " & nMinutme & " Minutes"
+            Return nDays & " Days, " & nHours & " Hours, " & nMinutes & " Minutes"
         End Get
     End Property
 
