@@ -207,12 +207,12 @@ Public Class ActivationKeyForm
         ' This runs on every activation, so returning from the receipt fills the fields. It also
         ' replaces anything already typed whenever key-shaped text is on the clipboard.
         If Clipboard.ContainsText() Then ' GetDataObject() is Nothing for an empty clipboard under Mono
-            Dim i As String = CType(Clipboard.GetDataObject().GetData(DataFormats.Text), String)
+            Dim clipText As String = CType(Clipboard.GetDataObject().GetData(DataFormats.Text), String)
             ' Finds six runs of four word characters anywhere in the clipboard text, with optional
             ' dashes between them. For example, "Key: ABCD-1234-EFGH-5678-IJKL-9012" or
             ' "ABCD1234EFGH5678IJKL9012" both give groups 1 to 6.
             Dim re As New Regex(TextBoxPaste.KeyPattern)
-            Dim m As Match = re.Match(i)
+            Dim m As Match = re.Match(clipText)
             If (m.Success) Then
                 PasteKey(m.Groups)
             End If
