@@ -68,7 +68,7 @@ case "${1:-}" in
     start)
         shift
         [ -f "$out/cookiecrumble" ] || build
-        with_licence_server display "$out/cookiecrumble" 001_cookiecrumble/src/bin/Release/net48/cookiecrumble.exe "$@"
+        with_licence_server display "$out/cookiecrumble" cookiecrumble/src/bin/Release/net48/cookiecrumble.exe "$@"
         ;;
     *) sed -n '2,6p' "$0"; exit 2 ;;
 esac

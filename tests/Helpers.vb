@@ -66,7 +66,7 @@ Module Helpers
     ''' </summary>
     Function StartProgram(ByVal ParamArray args As String()) As Process
         Dim info As New ProcessStartInfo(IO.Path.Combine(Root, "build", "cookiecrumble"), _
-            """" & IO.Path.Combine(Root, "001_cookiecrumble", "src", "bin", "Release", "net48", "cookiecrumble.exe") & """ " & String.Join(" ", args))
+            """" & IO.Path.Combine(Root, "cookiecrumble", "src", "bin", "Release", "net48", "cookiecrumble.exe") & """ " & String.Join(" ", args))
         info.UseShellExecute = False
         Return Process.Start(info)
     End Function

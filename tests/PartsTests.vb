@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 
 ''' <summary>
-''' The parts that the windows rest on: the tray context, the title bar of part 002, resources,
+''' The parts that the windows rest on: the tray context, the title bar (gdtitle), resources,
 ''' the DPI scaling and the browser checks.
 ''' </summary>
 Public Class PartsTests
