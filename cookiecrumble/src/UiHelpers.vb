@@ -46,15 +46,9 @@ Module UiHelpers
         Catch ex As InvalidOperationException
         End Try
 
-        brush.Dispose()
-
-        Using cap As Image = globals.Resources.GetImage("cap")
-            g.DrawImage(cap, 0, 0)
-        End Using
-        Using upperPen As New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), lowerPen As New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1)
-            g.DrawLine(upperPen, 0, height - 2, width, height - 2)
-            g.DrawLine(lowerPen, 0, height - 1, width, height - 1)
-        End Using
+        g.DrawImage(globals.Resources.GetImage("cap"), 0, 0)
+        g.DrawLine(New Pen(ColorTranslator.FromHtml("#8e8e8e"), 1), 0, height - 2, width, height - 2)
+        g.DrawLine(New Pen(ColorTranslator.FromHtml("#c6c6c6"), 1), 0, height - 1, width, height - 1)
 
         g.Dispose()
 
