@@ -107,4 +107,19 @@ Public Class KeyEntryTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EmptyTextOnTheClipboardKeepsTheTypedFieldsOnActivation()
+        Using other As New Form, f As ActivationKeyForm = ShowKeyForm()
+            Type(f, "ABCD")
+            other.Show()
+            other.Activate()
+            WaitFor(Function() Form.ActiveForm Is other)
+            Clipboard.SetDataObject(New DataObject(DataFormats.Text, ""), True)
+            f.Activate()
+            Assert.True(WaitFor(Function() Form.ActiveForm Is f))
+            Pump()
+            Assert.Equal("ABCD-----", Fields(f))
+        End Using
+    End Sub
+
 End Class

@@ -206,7 +206,7 @@ Public Class ActivationKeyForm
     Private Sub key_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         ' This runs on every activation, so returning from the receipt fills the fields. It also
         ' replaces anything already typed whenever key-shaped text is on the clipboard.
-        If Clipboard.ContainsText() Then ' GetDataObject() is Nothing for an empty clipboard under Mono
+        If Clipboard.ContainsText() AndAlso Clipboard.GetDataObject().GetDataPresent(DataFormats.Text) Then ' under Mono, GetDataObject() is Nothing for an empty clipboard, and ContainsText() is True for empty text
             Dim clipText As String = CType(Clipboard.GetDataObject().GetData(DataFormats.Text), String)
             ' Finds six runs of four word characters anywhere in the clipboard text, with optional
             ' dashes between them. For example, "Key: ABCD-1234-EFGH-5678-IJKL-9012" or
